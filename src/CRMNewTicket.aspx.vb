@@ -165,7 +165,7 @@ Partial Class CRMNewTicket
 
         End If
 
-        FillDepartments(ddlGroup.SelectedValue)
+        FillDepartments(_crmBll.GetGroupDetails(ddlGroup.SelectedValue).Rows(0)("GR_CODE"))
 
         FillNatureOfIssue(ddlGroup.SelectedValue)
         FillAgents(ddlGroup.SelectedValue)
