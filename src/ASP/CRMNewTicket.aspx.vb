@@ -6,6 +6,7 @@ Imports System.Web.UI.WebControls
 Namespace ASP
     Public Class crm_crmnewticket_aspx
         Inherits Global.CRMNewTicket
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object
@@ -312,7 +313,8 @@ Namespace ASP
             ctrl.TemplateControl = Me
             ' Starts hidden. It is a server cell with an ID, so server code can change its style
             ' on a postback.
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 10%; display: none;")
+            ctrl.Width = "10%"
+            CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none;")
             ctrl.ID = "divPatient"
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl("Patient #"))
@@ -349,7 +351,8 @@ Namespace ASP
             Dim ctrl As New HtmlTableCell("td")
             divPatId = ctrl
             ctrl.TemplateControl = Me
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 25%; display: none;")
+            ctrl.Width = "25%"
+            CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none;")
             ctrl.ID = "divPatId"
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        "))
@@ -634,7 +637,7 @@ Namespace ASP
             ctrl.ID = "divLastVisits"
             ' Hidden when first rendered. The three server buttons inside it do a normal postback,
             ' which is partial because of the enclosing panel.
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none; background-color: #fceabb; width: 62%; color: black;")
+            CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none;")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                            "))
             parser.AddParsedSubObject(__BuildControlbtnDate1())
