@@ -52,17 +52,17 @@ Partial Class CRMNewTicket
             Dim menuData As New DataTable
             menuData = oMenuBll.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "CM", "E", "")
             If menuData.Rows.Count > 0 Then
-                divAgeValue.Style.Remove("display")
-                divAge.Style.Remove("display")
+                divAgeValue.Style.Add("display", "")
+                divAge.Style.Add("display", "")
                 Dim pList() As DataRow
                 pList = CType(menuData, DataTable).Select("CMENU_UNIQUEID='CRM_HIS_INFO'")
                 If pList.Count > 0 Then
                     hdnHisEnabled.Value = True
-                    divPatient.Style.Remove("display")
-                    divPatId.Style.Remove("display")
-                    divDoctor.Style.Remove("display")
-                    divDocName.Style.Remove("display")
-                    divVisitDate.Style.Remove("display")
+                    divPatient.Style.Add("display", "")
+                    divPatId.Style.Add("display", "")
+                    divDoctor.Style.Add("display", "")
+                    divDocName.Style.Add("display", "")
+                    divVisitDate.Style.Add("display", "")
                     divTicketImage.Style.Add("margin-top", "-3%")
                     divTicketImage.Style.Add("position", "fixed")
                     divTicketImage.Style.Add("margin-left", "14%")
@@ -499,7 +499,7 @@ Partial Class CRMNewTicket
         LoadPatientDetails()
         Dim oDtVst As DataTable = _crmBll.GetLastVisitByPtID(txtPatientId.Value)
         If Not IsNothing(oDtVst) And oDtVst.Rows.Count > 0 Then
-            divLastVisits.Style.Remove("display")
+            divLastVisits.Style.Add("display", "")
             txtDate.Value = IIf(Not IsDBNull(oDtVst.Rows(0)("VSD_DATE")), _genFun.GetDateString(CDate(oDtVst.Rows(0)("VSD_DATE")), "dd/MM/yyyy"), "")
             btnDate1.Text = IIf(Not IsDBNull(oDtVst.Rows(0)("VSD_DATE")), _genFun.GetDateString(CDate(oDtVst.Rows(0)("VSD_DATE")), "dd/MM/yyyy"), "")
             btnDate2.Text = If(oDtVst.Rows.Count > 1 AndAlso Not IsDBNull(oDtVst.Rows(1)("VSD_DATE")), _genFun.GetDateString(CDate(oDtVst.Rows(1)("VSD_DATE")), "dd/MM/yyyy"), "")

@@ -313,8 +313,7 @@ Namespace ASP
             ctrl.TemplateControl = Me
             ' Starts hidden. It is a server cell with an ID, so server code can change its style
             ' on a postback.
-            ctrl.Width = "10%"
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none;")
+            CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 10%; display: none;")
             ctrl.ID = "divPatient"
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl("Patient #"))
@@ -351,8 +350,7 @@ Namespace ASP
             Dim ctrl As New HtmlTableCell("td")
             divPatId = ctrl
             ctrl.TemplateControl = Me
-            ctrl.Width = "25%"
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none;")
+            CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 25%; display: none;")
             ctrl.ID = "divPatId"
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        "))
@@ -637,7 +635,7 @@ Namespace ASP
             ctrl.ID = "divLastVisits"
             ' Hidden when first rendered. The three server buttons inside it do a normal postback,
             ' which is partial because of the enclosing panel.
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none;")
+            CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none; background-color: #fceabb; width: 62%; color: black;")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                            "))
             parser.AddParsedSubObject(__BuildControlbtnDate1())
