@@ -16,7 +16,7 @@ install() {
     apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q --no-install-recommends $PACKAGES
   fi
   (cd "$ROOT" && npm ci --no-audit --no-fund)
-  dotnet build "$ROOT/src/App.vbproj" -nologo -v q
+  dotnet build "$ROOT/src/App.vbproj" -nologo -v q -clp:ErrorsOnly
 }
 
 start() {
@@ -65,7 +65,7 @@ http {
 }
 NGINX
   nginx -c "$RUN/nginx.conf"
-  # The first request compiles nothing, but Mono's host takes a while to come up.
+  # Mono's host takes a while to answer its first request.
   for _ in $(seq 60); do
     curl -s -o /dev/null "http://127.0.0.1:$WEB_PORT/CRMLogin.aspx" && break
     sleep 1
@@ -77,6 +77,7 @@ stop() {
   for p in mono ftp; do
     if [ -f "$RUN/$p.pid" ]; then kill "$(cat "$RUN/$p.pid")" 2>/dev/null || true; rm -f "$RUN/$p.pid"; fi
   done
+  pg_ctlcluster 15 main stop 2>/dev/null || true
 }
 
 case "${1:-}" in
