@@ -21,7 +21,7 @@ install() {
 
 start() {
   stop 2>/dev/null || true
-  mkdir -p "$RUN/tmp" "$ROOT/src/CRM/Temp"
+  mkdir -p "$RUN/tmp"
   # PostgreSQL: a fresh database with the schema and the seed.
   pg_ctlcluster 15 main start 2>/dev/null || true
   runuser -u postgres -- psql -q -v ON_ERROR_STOP=1 <<SQL

@@ -10,7 +10,7 @@ Namespace Cylaza.Sysatro.CAS.Core
 
         Public Sub CheckCRMSession()
             Dim context As HttpContext = HttpContext.Current
-            If context.Session Is Nothing OrElse context.Session("UserCode") Is Nothing Then
+            If context.Session("UserCode") Is Nothing Then
                 context.Response.Redirect(SignInPage, False)
                 ' Under Mono the page goes on rendering after Response.End: the redirect goes out
                 ' now, and nothing after it.
