@@ -2,8 +2,6 @@ Imports Cylaza.Sysatro.CAS.Core
 
 Namespace Cylaza.Sysatro.CAS.Domain
     Public Class HospitalDto
-        Public Property HospitalCode As String
-        Public Property HospitalName As String
         Public Property CentralHospital As Boolean
     End Class
 
@@ -13,8 +11,7 @@ Namespace Cylaza.Sysatro.CAS.Domain
         ''' <summary>The hospitals, the main one first.</summary>
         Public Function Retrieve(ByVal criteria As Criteria) As List(Of HospitalDto)
             Return (From row In RetrieveAsDt().AsEnumerable()
-                    Select New HospitalDto With {.HospitalCode = row("HospitalCode"), .HospitalName = row("HospitalName"),
-                                                 .CentralHospital = row("CentralHospital")}).ToList()
+                    Select New HospitalDto With {.CentralHospital = row("CentralHospital")}).ToList()
         End Function
 
         Public Function RetrieveAsDt() As DataTable
