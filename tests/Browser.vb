@@ -64,13 +64,12 @@ Public Class Browser
         For i As Integer = 0 To changes.Length - 1 Step 2
             form(changes(i)) = changes(i + 1)
         Next
-        Dim request As New HttpRequestMessage(HttpMethod.Post, PageUrl) With {.Content = New FormUrlEncodedContent(form)}
         If isPartial Then
             form("ScriptManager1") = "UpdatePanle1|" & target
             form("__ASYNCPOST") = "true"
-            request.Content = New FormUrlEncodedContent(form)
-            request.Headers.Add("X-MicrosoftAjax", "Delta=true")
         End If
+        Dim request As New HttpRequestMessage(HttpMethod.Post, PageUrl) With {.Content = New FormUrlEncodedContent(form)}
+        If isPartial Then request.Headers.Add("X-MicrosoftAjax", "Delta=true")
         Return client.SendAsync(request).Result.Content.ReadAsStringAsync().Result
     End Function
 
@@ -126,10 +125,10 @@ Public Class Store
         Return Path.Combine(Root, ".run", "ftp", "PatientDocs", ptNo, "CRMTickets", fileName)
     End Function
 
+    Private Shared ReadOnly Connection As String = XDocument.Load(Path.Combine(Root, "src", "web.config"))...<connectionStrings>.<add>.First().@connectionString
+
     Public Shared Function Rows(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
-        Dim config = XDocument.Load(Path.Combine(Root, "src", "web.config"))
-        Dim connection As String = config...<connectionStrings>.<add>.First().@connectionString
-        Using conn As New NpgsqlConnection(connection)
+        Using conn As New NpgsqlConnection(Connection)
             conn.Open()
             Dim cmd As New NpgsqlCommand(sql, conn)
             For i As Integer = 0 To values.Length - 1

@@ -11,12 +11,10 @@ Namespace Cylaza.Sysatro.CAS.Domain
     ''' <summary>The hospital's settings, kept in app_settings by key.</summary>
     Public Class SettingsBLL
         Public Function GetHospitalSettings() As HospitalSettingsDto
-            Dim settings As New HospitalSettingsDto
-            settings.FtpImagePath = AppsettingsBLL.GetValue("FtpImagePath")
-            settings.FtpUserName = AppsettingsBLL.GetValue("FtpUserName")
-            settings.FtpPassword = AppsettingsBLL.GetValue("FtpPassword")
-            settings.WebImagePath = AppsettingsBLL.GetValue("WebImagePath")
-            Return settings
+            Dim values = DbHelper.GetTable("SELECT as_key, as_value FROM app_settings").AsEnumerable().ToDictionary(Function(r) CStr(r(0)), Function(r) CStr(r(1)))
+            Dim setting = Function(key As String) If(values.ContainsKey(key), values(key), "")
+            Return New HospitalSettingsDto With {.FtpImagePath = setting("FtpImagePath"), .FtpUserName = setting("FtpUserName"),
+                                                 .FtpPassword = setting("FtpPassword"), .WebImagePath = setting("WebImagePath")}
         End Function
     End Class
 
@@ -26,7 +24,7 @@ Namespace Cylaza.Sysatro.CAS.Domain
             Return GetValue("DocumentFileTypes")
         End Function
 
-        Friend Shared Function GetValue(ByVal key As String) As String
+        Private Shared Function GetValue(ByVal key As String) As String
             Return If(CStr(DbHelper.Scalar("SELECT as_value FROM app_settings WHERE as_key = @p0", key)), "")
         End Function
     End Class
