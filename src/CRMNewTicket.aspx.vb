@@ -646,7 +646,7 @@ Partial Class CRMNewTicket
         Return True
     End Function
 
-    <WebMethod()> _
+    <WebMethod(EnableSession:=True)> _
     Public Shared Function UploadImage(ByVal data As String, ByVal ext As String, ByVal filereal As String, ByVal ptno As String, ByVal ptname As String) As Dictionary(Of String, String)
         Dim genfun As New GenFunction()
         Dim Filereal1 As String = ""
@@ -662,6 +662,11 @@ Partial Class CRMNewTicket
 
         Dim results As New Dictionary(Of String, String)()
         Try
+            Dim allowedTypes() As String = New AppsettingsBLL().GetDocumentFileTypes().ToUpper().Split(","c)
+            If IsNothing(HttpContext.Current.Session("UserCode")) OrElse Not allowedTypes.Any(Function(type) type.Trim() <> "" And type.Trim() = ext.Trim().ToUpper()) Then
+                results.Add("value", "")
+                Return results
+            End If
             Dim oSettingsBll As New SettingsBLL
             Dim hospitalSettings As New HospitalSettingsDto
             hospitalSettings = oSettingsBll.GetHospitalSettings()
@@ -825,7 +830,7 @@ Partial Class CRMNewTicket
         Return value.IndexOfAny(Path.GetInvalidFileNameChars()) < 0 AndAlso value <> "." AndAlso value <> ".."
     End Function
 
-    <WebMethod()>
+    <WebMethod(EnableSession:=True)>
     Public Shared Function DeleteImage(ByVal imageName As String, ByVal ptno As String, ByVal vpath As String, ByVal attslno As String) As String
         Dim result = ""
         Dim genFunc As New GenFunction()
@@ -863,7 +868,7 @@ Partial Class CRMNewTicket
                 filefolder = "/" & filefolder & "/"
             End If
 
-            If Not IsPlainName(ptno) OrElse Not IsPlainName(imageName) Then
+            If IsNothing(HttpContext.Current.Session("UserCode")) OrElse Not IsPlainName(ptno) OrElse Not IsPlainName(imageName) Then
                 Return result
             End If
 

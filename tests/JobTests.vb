@@ -93,6 +93,8 @@ Public Class JobTests
 
         Dim count As Object = Store.Rows("SELECT count(*) FROM crm_ticket_attachments").Rows(0)(0)
         Assert.Equal("", b.Upload("docs/secret.pdf", "P100", "Anil Varma"))
+        Assert.Equal("", b.Upload("setup.exe", "P100", "Anil Varma"))
+        Assert.Equal("", New Browser().Upload("unsigned.pdf", "P100", "Anil Varma"))
         Assert.Equal(count, Store.Rows("SELECT count(*) FROM crm_ticket_attachments").Rows(0)(0))
     End Sub
 
@@ -116,7 +118,11 @@ Public Class JobTests
         Dim b = Browser.SignedIn()
         Dim slno As String = b.Upload("old.pdf", "P100", "Anil Varma")
         Dim name As String = CStr(Store.Rows("SELECT cac_filename FROM crm_ticket_attachments WHERE ca_slno = @p0", CInt(slno)).Rows(0)(0))
-        Assert.Equal("{""d"":""Success""}", b.CallMethod("DeleteImage", "{""imageName"":""" & name & """,""ptno"":""P100"",""vpath"":""" & name & """,""attslno"":""" & slno & """}"))
+        Dim json As String = "{""imageName"":""" & name & """,""ptno"":""P100"",""vpath"":""" & name & """,""attslno"":""" & slno & """}"
+        Assert.Equal("{""d"":""""}", New Browser().CallMethod("DeleteImage", json))
+        Assert.True(IO.File.Exists(Store.FtpFile("P100", name)))
+        Assert.Equal(1, Store.Rows("SELECT 1 FROM crm_ticket_attachments WHERE ca_slno = @p0", CInt(slno)).Rows.Count)
+        Assert.Equal("{""d"":""Success""}", b.CallMethod("DeleteImage", json))
         Assert.False(IO.File.Exists(Store.FtpFile("P100", name)))
         Assert.Equal(0, Store.Rows("SELECT 1 FROM crm_ticket_attachments WHERE ca_slno = @p0", CInt(slno)).Rows.Count)
     End Sub
