@@ -14,7 +14,7 @@ CREATE TABLE patients (pt_no varchar(20) PRIMARY KEY, ptc_ptname varchar(100) NO
     ptn_yearage int NOT NULL DEFAULT 0, ptn_monthage int NOT NULL DEFAULT 0, ptn_dayage int NOT NULL DEFAULT 0,
     ptc_mobile varchar(25), sa_code int REFERENCES salutations, sf_code int REFERENCES scanned_file_stores);
 CREATE TABLE visits (vs_slno serial PRIMARY KEY, pt_no varchar(20) REFERENCES patients, mh_code varchar(10) REFERENCES hospitals,
-    do_code varchar(10) REFERENCES doctors, vsd_date timestamp NOT NULL);
+    do_code varchar(10) REFERENCES doctors, vsd_date timestamp);
 CREATE TABLE consultations (cn_slno serial PRIMARY KEY, pt_no varchar(20) REFERENCES patients, mh_code varchar(10) REFERENCES hospitals,
     do_code varchar(10) REFERENCES doctors, cnd_date timestamp NOT NULL);
 CREATE TABLE admissions (ip_no varchar(20) PRIMARY KEY, pt_no varchar(20) REFERENCES patients, mh_code varchar(10) REFERENCES hospitals,

@@ -500,8 +500,8 @@ Partial Class CRMNewTicket
         Dim oDtVst As DataTable = _crmBll.GetLastVisitByPtID(txtPatientId.Value)
         If Not IsNothing(oDtVst) And oDtVst.Rows.Count > 0 Then
             divLastVisits.Style.Add("display", "")
-            txtDate.Value = IIf(Not IsDBNull(oDtVst.Rows(0)("VSD_DATE")), _genFun.GetDateString(CDate(oDtVst.Rows(0)("VSD_DATE")), "dd/MM/yyyy"), "")
-            btnDate1.Text = IIf(Not IsDBNull(oDtVst.Rows(0)("VSD_DATE")), _genFun.GetDateString(CDate(oDtVst.Rows(0)("VSD_DATE")), "dd/MM/yyyy"), "")
+            txtDate.Value = If(Not IsDBNull(oDtVst.Rows(0)("VSD_DATE")), _genFun.GetDateString(CDate(oDtVst.Rows(0)("VSD_DATE")), "dd/MM/yyyy"), "")
+            btnDate1.Text = If(Not IsDBNull(oDtVst.Rows(0)("VSD_DATE")), _genFun.GetDateString(CDate(oDtVst.Rows(0)("VSD_DATE")), "dd/MM/yyyy"), "")
             btnDate2.Text = If(oDtVst.Rows.Count > 1 AndAlso Not IsDBNull(oDtVst.Rows(1)("VSD_DATE")), _genFun.GetDateString(CDate(oDtVst.Rows(1)("VSD_DATE")), "dd/MM/yyyy"), "")
             btnDate3.Text = If(oDtVst.Rows.Count > 2 AndAlso Not IsDBNull(oDtVst.Rows(2)("VSD_DATE")), _genFun.GetDateString(CDate(oDtVst.Rows(2)("VSD_DATE")), "dd/MM/yyyy"), "")
         End If

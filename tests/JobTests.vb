@@ -59,6 +59,12 @@ Public Class JobTests
         Assert.Equal({"01/12/2026", "20/11/2026", "15/10/2026"}, {b.Value("btnDate1"), b.Value("btnDate2"), b.Value("btnDate3")})
         Assert.Equal("01/12/2026", b.Value("txtDate"))
         Assert.DoesNotContain("display: none", b.Tag("divLastVisits"))
+
+        Store.Rows("INSERT INTO visits (pt_no, mh_code, do_code) VALUES ('P102', 'H1', 'D3')")
+        b.PostBack("btnLastVisits", "txtPatientId", "P102")
+        Assert.StartsWith("<div", b.Tag("divLastVisits"))
+        Assert.DoesNotContain("display: none", b.Tag("divLastVisits"))
+        Assert.Equal("", b.Value("txtDate"))
     End Sub
 
     <Fact>
