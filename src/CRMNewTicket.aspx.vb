@@ -31,7 +31,7 @@ Partial Class CRMNewTicket
                 FillSourceOfInfo()
                 FillPriority()
                 FillRequestTypes()
-                FillAgents()
+                FillAgents(ddlGroup.SelectedValue)
                 FillStatus()
                 Dim appSettingBll As New AppsettingsBLL
                 sAllowedTypes = appSettingBll.GetDocumentFileTypes()
@@ -341,6 +341,7 @@ Partial Class CRMNewTicket
 
         Catch ex As Exception
             Dim genFun As New GenFunction()
+            genFun.RunScript(Me, "ShowError('Warning','Please enter a Valid Patient Number ')", False)
             genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
@@ -485,6 +486,7 @@ Partial Class CRMNewTicket
             _genFun.RunScript(Me, "CloseTicket();", True)
         Catch ex As Exception
             Dim genFun As New GenFunction()
+            genFun.RunScript(Me, "ShowError('Error','There is an Error')", False)
             genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
@@ -759,7 +761,7 @@ Partial Class CRMNewTicket
             End If
         Catch ex As Exception
             genfun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
-            results.Add("vale", "")
+            results.Add("value", "")
             Return results
         Finally
             memStream.Flush()
@@ -783,6 +785,7 @@ Partial Class CRMNewTicket
                 hresponse.Close()
                 Dim genFun As New GenFunction()
                 genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+                Return False
             End If
         End Try
         Return True
@@ -811,6 +814,7 @@ Partial Class CRMNewTicket
             requestStream.Write(fbytes, 0, fbytes.Length)
             requestStream.Close()
             Dim ftpResponse As FtpWebResponse = DirectCast(ftpRequest.GetResponse, FtpWebResponse)
+            ftpResponse.Close()
             Dim oFileInfo As FileInfo = New FileInfo(filename)
             If oFileInfo.Exists Then
                 IO.File.Delete(filename)
@@ -890,6 +894,7 @@ Partial Class CRMNewTicket
             genFunc.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
             Dim hresponse As FtpWebResponse = DirectCast(ex.Response, FtpWebResponse)
             If hresponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
+                Dim attid = New CrmBLL().DeleteImage(attslno, imageName)
                 result = "Success"
                 Return result
             Else
@@ -898,7 +903,6 @@ Partial Class CRMNewTicket
         Finally
 
         End Try
-        result = "Success"
         Return result
     End Function
 End Class

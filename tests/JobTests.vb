@@ -9,7 +9,7 @@ Public Class JobTests
         Assert.Equal(New String() {"High", "Medium", "Low"}, b.Options("ddlPriority"))
         Assert.Equal(New String() {"Complaint", "Enquiry", "Feedback"}, b.Options("ddlRequestType"))
         Assert.Equal(New String() {"Open", "In Progress", "Closed"}, b.Options("ddlStatus"))
-        Assert.Equal(New String() {"--Select--", "Asha Nair", "Lena Joseph", "Ravi Kumar"}, b.Options("ddlAgent"))
+        Assert.Equal(New String() {"--Select--", "Ravi Kumar"}, b.Options("ddlAgent"))
         Assert.Equal(New String() {"Front Office"}, b.Options("ddlDepartment"))
         Assert.Equal(New String() {"Appointment delayed", "Appointment cancelled"}, b.Options("ddlIssueNature"))
         Assert.Equal("H1", b.Selected("ddlHospital"))
