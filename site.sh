@@ -67,7 +67,7 @@ NGINX
   nginx -c "$RUN/nginx.conf"
   # Mono's host takes a while to answer its first request.
   for _ in $(seq 60); do
-    curl -s -o /dev/null "http://127.0.0.1:$WEB_PORT/CRMLogin.aspx" && break
+    curl -sf -o /dev/null "http://127.0.0.1:$WEB_PORT/CRMLogin.aspx" && break
     sleep 1
   done
 }
