@@ -43,7 +43,7 @@ Namespace Cylaza.Sysatro.CAS.Domain
         End Function
 
         Public Function GetLastVisitByPtID(ByVal ptNo As String) As DataTable
-            Return DbHelper.GetTable("SELECT vs_slno ""VS_SLNO"", vsd_date ""VSD_DATE"", do_code ""DO_CODE"" FROM visits WHERE pt_no = @p0 ORDER BY vsd_date DESC", ptNo)
+            Return DbHelper.GetTable("SELECT vs_slno ""VS_SLNO"", vsd_date ""VSD_DATE"", do_code ""DO_CODE"" FROM visits WHERE pt_no = @p0 ORDER BY vsd_date DESC NULLS LAST", ptNo)
         End Function
 
         ''' <summary>

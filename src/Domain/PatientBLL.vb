@@ -9,7 +9,7 @@ Namespace Cylaza.Sysatro.CAS.Domain
         Public Function GetPatientById(ByVal ptNo As String, ByVal name As String, ByVal mobile As String, ByVal sex As String, ByVal hoCode As String) As DataTable
             Return DbHelper.GetTable("SELECT p.pt_no ""PT_NO"", p.ptc_ptname ""PTC_PTNAME"", p.ptc_sex ""PTC_SEX"", p.ptn_yearage ""PTN_YEARAGE"", " &
                 "p.ptn_monthage ""PTN_MONTHAGE"", p.ptn_dayage ""PTN_DAYAGE"", p.ptc_mobile ""PTC_MOBILE"", p.sa_code ""SalutationCode"", " &
-                "(SELECT d.doc_name FROM visits v JOIN doctors d ON d.do_code = v.do_code WHERE v.pt_no = p.pt_no ORDER BY v.vsd_date DESC LIMIT 1) ""LastVisitedDoctor"" " &
+                "(SELECT d.doc_name FROM visits v JOIN doctors d ON d.do_code = v.do_code WHERE v.pt_no = p.pt_no ORDER BY v.vsd_date DESC NULLS LAST LIMIT 1) ""LastVisitedDoctor"" " &
                 "FROM patients p WHERE p.pt_no = @p0 AND (@p1 = '' OR p.ptc_ptname ILIKE @p1) AND (@p2 = '' OR p.ptc_mobile = @p2) " &
                 "AND (@p3 = '' OR p.ptc_sex = @p3) AND (@p4 = '' OR EXISTS (SELECT 1 FROM visits v WHERE v.pt_no = p.pt_no AND v.mh_code = @p4))",
                 ptNo, If(name, ""), If(mobile, ""), If(sex, ""), If(hoCode, ""))
