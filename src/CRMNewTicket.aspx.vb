@@ -49,13 +49,12 @@ Partial Class CRMNewTicket
     Public Sub CheckUserRights()
         Try
             Dim oMenuBll As New MenuBLL()
-            Dim menuData As New DataTable
-            menuData = oMenuBll.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "CM", "E", "")
+            Dim menuData As DataTable = oMenuBll.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "CM", "E", "")
             If menuData.Rows.Count > 0 Then
                 divAgeValue.Style.Add("display", "")
                 divAge.Style.Add("display", "")
                 Dim pList() As DataRow
-                pList = CType(menuData, DataTable).Select("CMENU_UNIQUEID='CRM_HIS_INFO'")
+                pList = menuData.Select("CMENU_UNIQUEID='CRM_HIS_INFO'")
                 If pList.Count > 0 Then
                     hdnHisEnabled.Value = True
                     divPatient.Style.Add("display", "")
@@ -196,11 +195,9 @@ Partial Class CRMNewTicket
     End Sub
     Private Sub FillBusinessUnit()
         Dim oHospitalBll As New HospitalBLL()
-        Dim oHospitalDto As New HospitalDto()
         Dim oCriteria As New Criteria
-        oHospitalDto = oHospitalBll.Retrieve(oCriteria)(0)
+        Dim oHospitalDto As HospitalDto = oHospitalBll.Retrieve(oCriteria)(0)
         If oHospitalDto.CentralHospital = False Then
-            Dim hoCode = Session("HoCode")
             ddlHospital.Enabled = False
             Dim dtBu As DataTable = oHospitalBll.RetrieveAsDt()
             ddlHospital.DataSource = dtBu
@@ -264,9 +261,6 @@ Partial Class CRMNewTicket
         End If
         Dim ptinfo As New DataTable
         Try
-            Dim yearAge As Integer
-            Dim monthAge As Integer
-            Dim dayAge As Integer
             If (patientNo.Trim.Length > 0) Then
 
                 PtList = ptBll.GetPatientById(patientNo, "", "", "", "")
@@ -321,11 +315,6 @@ Partial Class CRMNewTicket
                 End If
             End If
 
-            Dim genFun As New GenFunction
-
-            Dim admittedOn As New DateTime
-            Dim isAdmitted As Boolean = False
-
             If Not IsNothing(Adno) Then
                 If Adno.Length > 0 Then
                     ptinfo = ipBLL.GetPatientBedInfoById(Adno, "")
@@ -347,9 +336,8 @@ Partial Class CRMNewTicket
     End Sub
     Public Sub LoadPatientDetails()
         Try
-            Dim PatNum As String = txtPatientId.Value
             If (txtPatientId.Value.Trim().Length > 0) Then
-                Dim ptno As String = New PatientBLL().PatientNumberConvert(PatNum)
+                Dim ptno As String = New PatientBLL().PatientNumberConvert(txtPatientId.Value)
                 txtPatientId.Value = ptno
                 LoadPatientInfo(ptno)
                 txtPatientId.Visible = True
@@ -472,9 +460,7 @@ Partial Class CRMNewTicket
                 oTck.CTD_LASTVISITDATE = Date.MinValue
             End If
 
-            Dim objStatus As Object
-            objStatus = New Object()
-            objStatus = New CrmBLL().SaveTickets(oTck, hdnslnos.Value.Trim())
+            Dim objStatus As Object = New CrmBLL().SaveTickets(oTck, hdnslnos.Value.Trim())
 
             If TypeOf (objStatus) Is Boolean Then
                 If objStatus = True Then
@@ -517,10 +503,8 @@ Partial Class CRMNewTicket
             Dim WebImagePath As String = ""
             Dim filefolder As String = ""
             Dim DocumentDate As DateTime
-            Dim dtImages As New DataTable
             Dim oSettingsBll As New SettingsBLL
-            Dim hospitalSettings As New HospitalSettingsDto
-            hospitalSettings = oSettingsBll.GetHospitalSettings()
+            Dim hospitalSettings As HospitalSettingsDto = oSettingsBll.GetHospitalSettings()
             Dim oPatientFileBll As New PatientFileBLL
             Dim dt = oPatientFileBll.GetScannedFilePath(txtPatientId.Value.Trim())
             If dt.Rows.Count > 0 Then
@@ -557,18 +541,14 @@ Partial Class CRMNewTicket
 
             Dim fullWebPath As String = WebImagePath & patientfolder
 
-            Dim dtimageData As New DataTable
-            Dim oCrmBll As New CrmBLL
-
-            dtimageData = oCrmBll.GetUploadedData(hdnslnos.Value.Trim())
+            Dim dtimageData As DataTable = _crmBll.GetUploadedData(hdnslnos.Value.Trim())
 
             Dim sb As StringBuilder = New StringBuilder
             If dtimageData.Rows.Count > 0 Then
                 For i = 0 To dtimageData.Rows.Count - 1
                     sb.AppendLine("        <div id='divAttachmnt' style='width: 91%;'>")
                     If Not IsDBNull(dtimageData.Rows(i).Item("CAC_FILETYPE")) Then
-                        Dim imgurlextnsion = ""
-                        imgurlextnsion = dtimageData.Rows(i).Item("CAC_FILETYPE")
+                        Dim imgurlextnsion As String = dtimageData.Rows(i).Item("CAC_FILETYPE")
                         If (imgurlextnsion.Trim() = "gif") Then
                             sb.AppendLine(" <div style='float:left;'><img src='../img/gifs.png' style='height: 23px;' /></div>")
                         ElseIf (imgurlextnsion = "jpg" Or imgurlextnsion = "jpeg") Then
@@ -616,7 +596,6 @@ Partial Class CRMNewTicket
 
     Protected Sub btnUpload_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUpload.Click
         LoadAttachments()
-        Dim fileName As String = ""
         Dim Mypath As String = Server.MapPath("Temp/")
         Dim delfile() As String = System.IO.Directory.GetFiles(Mypath)
         For Each foundFile As String In delfile
@@ -670,8 +649,7 @@ Partial Class CRMNewTicket
                 Return results
             End If
             Dim oSettingsBll As New SettingsBLL
-            Dim hospitalSettings As New HospitalSettingsDto
-            hospitalSettings = oSettingsBll.GetHospitalSettings()
+            Dim hospitalSettings As HospitalSettingsDto = oSettingsBll.GetHospitalSettings()
             Dim oPatientFileBll As New PatientFileBLL
             Dim dt = oPatientFileBll.GetScannedFilePath(ptno)
             If dt.Rows.Count > 0 Then
@@ -708,8 +686,7 @@ Partial Class CRMNewTicket
             End If
 
             If filereal.Trim <> "" Then
-                Dim filerealsplit As String = filereal.Trim()
-                Dim name As String() = filerealsplit.Split("\"c)
+                Dim name As String() = filereal.Trim().Split("\"c)
                 Filereal1 = name(2)
                 If Filereal1 <> "" Then
                     Filereal1 = Filereal1.Replace(" ", "")
@@ -723,7 +700,7 @@ Partial Class CRMNewTicket
             End If
 
             If (FolderCreate(patientfolder, FtpUser, FtpPassword, ftppath, patientfolder)) Then
-                Dim NewName As String = ptno + "_" + ptname + "_" + Date.Now.ToString("ddMMyyyyhhmmss") + "_" + Filereal1 & ""
+                Dim NewName As String = ptno + "_" + ptname + "_" + Date.Now.ToString("ddMMyyyyhhmmss") + "_" + Filereal1
                 If ((Not memStream Is Stream.Null) Or (Not IsNothing(memStream))) Then
                     Dim filetempPath = HttpContext.Current.Server.MapPath("Temp/")
                     If Not IO.Directory.Exists(filetempPath) Then
@@ -822,7 +799,6 @@ Partial Class CRMNewTicket
             End If
             Return True
         Catch ex As WebException
-            Dim requestresponse As FtpWebResponse = DirectCast(ex.Response, FtpWebResponse)
             Dim genFun As New GenFunction()
             genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
             Throw
@@ -844,8 +820,7 @@ Partial Class CRMNewTicket
         Dim FtpPath As String = ""
         Try
             Dim oSettingsBll As New SettingsBLL
-            Dim hospitalSettings As New HospitalSettingsDto
-            hospitalSettings = oSettingsBll.GetHospitalSettings()
+            Dim hospitalSettings As HospitalSettingsDto = oSettingsBll.GetHospitalSettings()
             Dim oPatientFileBll As New PatientFileBLL
             Dim dt = oPatientFileBll.GetScannedFilePath(ptno)
             If dt.Rows.Count > 0 Then
@@ -900,8 +875,6 @@ Partial Class CRMNewTicket
             Else
                 hresponse.Close()
             End If
-        Finally
-
         End Try
         Return result
     End Function
