@@ -22,8 +22,7 @@ Partial Class CRMNewTicket
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Page.IsPostBack Then
             Try
-                Dim genFun As New GenFunction
-                genFun.CheckCRMSession()
+                _genFun.CheckCRMSession()
                 CheckUserRights()
                 FillGroup()
                 FillBusinessUnit()
@@ -73,8 +72,7 @@ Partial Class CRMNewTicket
                 End If
             End If
         Catch ex As Exception
-            Dim genFun As New GenFunction
-            genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            _genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
 
     End Sub
@@ -329,9 +327,8 @@ Partial Class CRMNewTicket
 
 
         Catch ex As Exception
-            Dim genFun As New GenFunction()
-            genFun.RunScript(Me, "ShowError('Warning','Please enter a Valid Patient Number ')", False)
-            genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            _genFun.RunScript(Me, "ShowError('Warning','Please enter a Valid Patient Number ')", False)
+            _genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
     Public Sub LoadPatientDetails()
@@ -346,8 +343,7 @@ Partial Class CRMNewTicket
                 _genFun.RunScript(Me, "ShowError('Warning','Please Enter a Valid Patient Number ');", False)
             End If
         Catch ex As Exception
-            Dim genFun As New GenFunction()
-            genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            _genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
 
@@ -471,9 +467,8 @@ Partial Class CRMNewTicket
             End If
             _genFun.RunScript(Me, "CloseTicket();", True)
         Catch ex As Exception
-            Dim genFun As New GenFunction()
-            genFun.RunScript(Me, "ShowError('Error','There is an Error')", False)
-            genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            _genFun.RunScript(Me, "ShowError('Error','There is an Error')", False)
+            _genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
 
@@ -813,7 +808,7 @@ Partial Class CRMNewTicket
     <WebMethod(EnableSession:=True)>
     Public Shared Function DeleteImage(ByVal imageName As String, ByVal ptno As String, ByVal vpath As String, ByVal attslno As String) As String
         Dim result = ""
-        Dim genFunc As New GenFunction()
+        Dim genFun As New GenFunction()
         Dim UserName As String = ""
         Dim FtpPassword As String = ""
         Dim filefolder As String = ""
@@ -866,7 +861,7 @@ Partial Class CRMNewTicket
             result = "Success"
             Return result
         Catch ex As WebException
-            genFunc.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            genFun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
             Dim hresponse As FtpWebResponse = DirectCast(ex.Response, FtpWebResponse)
             If hresponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
                 Dim attid = New CrmBLL().DeleteImage(attslno, imageName)
