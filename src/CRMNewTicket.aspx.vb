@@ -600,17 +600,17 @@ Partial Class CRMNewTicket
     Private Function ValidateImageData() As Boolean
         _genFun.RunScript(Me, "loadTabs();", False)
         If FupFname.HasFile Then
-            Dim _fileImage As String = FupFname.FileName
+            Dim fileImage As String = FupFname.FileName
 
             Dim types = ViewState("sFileTypes").ToString()
 
-            Dim xFiles() As String = types.Split(","c)
+            Dim allowedTypes() As String = types.Split(","c)
 
-            Dim str = From type In xFiles
-                      Where type.Trim() = _fileImage.Substring(_fileImage.LastIndexOf(".") + 1).ToUpper().Trim() And type <> ""
-                      Select type
+            Dim matches = From type In allowedTypes
+                          Where type.Trim() = fileImage.Substring(fileImage.LastIndexOf(".") + 1).ToUpper().Trim() And type <> ""
+                          Select type
 
-            If str.FirstOrDefault() = "" Then
+            If matches.FirstOrDefault() = "" Then
                 _genFun.RunScript(Me, "ShowError('Error','Uploaded file type is not allowed');", True)
                 spfile.InnerText = ""
                 Return False
@@ -634,7 +634,7 @@ Partial Class CRMNewTicket
         Dim FtpPassword As String = ""
         Dim FtpUser As String = ""
         Dim ftppath As String = ""
-        Dim pat As String = ""
+        Dim filefolder As String = ""
 
         Dim results As New Dictionary(Of String, String)()
         Try
@@ -664,15 +664,15 @@ Partial Class CRMNewTicket
                 FtpPassword = hospitalSettings.FtpPassword
             End If
 
-            pat = ConfigurationManager.AppSettings("PatientFileFolder")
-            If IsNothing(pat) Then
-                pat = "/PatientDocs/"
-            ElseIf (String.IsNullOrEmpty(pat)) Then
-                pat = "/PatientDocs/"
+            filefolder = ConfigurationManager.AppSettings("PatientFileFolder")
+            If IsNothing(filefolder) Then
+                filefolder = "/PatientDocs/"
+            ElseIf (String.IsNullOrEmpty(filefolder)) Then
+                filefolder = "/PatientDocs/"
             Else
-                pat = "/" & pat & "/"
+                filefolder = "/" & filefolder & "/"
             End If
-            Dim patientfolder As String = pat + ptno + "/CRMTickets/"
+            Dim patientfolder As String = filefolder + ptno + "/CRMTickets/"
 
             If ptname.Trim <> "" Then
                 ptname = ptname.Replace(" ", "")
