@@ -189,9 +189,8 @@ Namespace ASP
             ' The children are added in exactly the order that __Render__control2's indexes
             ' assume. The content-type meta has to stay at index 0.
             Dim ctrl As New HtmlHead("head")
-            Dim contentTypeMeta As HtmlMeta = __BuildControl__control3()
             Dim parser As IParserAccessor = ctrl
-            parser.AddParsedSubObject(contentTypeMeta)
+            parser.AddParsedSubObject(__BuildControl__control3())
             parser.AddParsedSubObject(__BuildControltitName())
             parser.AddParsedSubObject(__BuildControl__control4())
             parser.AddParsedSubObject(__BuildControl__control5())
@@ -579,8 +578,8 @@ Namespace ASP
         Private Function __BuildControlbtnLastVisits() As HtmlInputButton
             Dim ctrl As New HtmlInputButton()
             btnLastVisits = ctrl
-            ' type="button": this button shows the visit row on the client and never posts back by
-            ' itself.
+            ' type="button": the button does not submit the form; its ServerClick handler makes it
+            ' post back through __doPostBack.
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "button")
             ctrl.ID = "btnLastVisits"
             ctrl.Value = "Last 3 Visits"
@@ -806,10 +805,10 @@ Namespace ASP
         Private Function __BuildControltxtDescription() As CKEditor.NET.CKEditorControl
             Dim ctrl As New CKEditor.NET.CKEditorControl()
             txtDescription = ctrl
-            CType(ctrl, Control).TemplateControl = Me
-            CType(ctrl, Control).ApplyStyleSheetSkin(Me)
-            CType(ctrl, Control).ID = "txtDescription"
-            CType(ctrl, WebControl).CssClass = "Mandatory"
+            ctrl.TemplateControl = Me
+            ctrl.ApplyStyleSheetSkin(Me)
+            ctrl.ID = "txtDescription"
+            ctrl.CssClass = "Mandatory"
             ' The editor area is fixed at 115 pixels high.
             ctrl.Height = New Unit(115.0R, UnitType.Pixel)
             ' The editor's client files load from this folder under the application root, so it
@@ -967,9 +966,8 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Sub __BuildControl__control28(ByVal __ctrl As Control)
-            Dim rowLiteral As DataBoundLiteralControl = __BuildControl__control29()
             Dim parser As IParserAccessor = __ctrl
-            parser.AddParsedSubObject(rowLiteral)
+            parser.AddParsedSubObject(__BuildControl__control29())
             parser.AddParsedSubObject(__BuildControl__control30())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                                        "))
             parser.AddParsedSubObject(__BuildControl__control31())
@@ -1041,8 +1039,8 @@ Namespace ASP
             Dim ctrl As New HtmlInputButton()
             btnSave = ctrl
             ctrl.TemplateControl = Me
-            ' type="button" means clicking Save does not submit the form. Anything it does has to
-            ' come from a script handler.
+            ' type="button": the button does not submit the form; its ServerClick handler makes it
+            ' post back through __doPostBack.
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "button")
             CType(ctrl, IAttributeAccessor).SetAttribute("class", "NewButton NButton")
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "margin-top: 9px; margin-right: 13px; float: right; width: 60px;")
